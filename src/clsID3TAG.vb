@@ -157,8 +157,8 @@ Public Class clsID3TAG
 
                             strVal = ""
                             If i > 1 Then
-                                ReDim bytEnc(i - 1)
-                                Array.ConstrainedCopy(bytFrameData, 2, bytEnc, 0, bytEnc.Length)
+                                ReDim bytEnc(i - 2)
+                                Array.ConstrainedCopy(bytFrameData, 1, bytEnc, 0, bytEnc.Length)
 
                                 Select Case bytFlag
                                     Case 0
@@ -222,12 +222,12 @@ Public Class clsID3TAG
                 End If
 
                 ReDim bytV1data(29)
-                ' The second 30-byte field is stored under TCOM.
+                ' The second 30-byte field is the artist, stored under TPE1.
                 br.Read(bytV1data, 0, bytV1data.Length)
                 strVal = System.Text.Encoding.GetEncoding("Shift-jis").GetString(bytV1data)
 
-                If FrameList.IndexOfKey("TCOM") = -1 Then
-                    FrameList.Add("TCOM", strVal)
+                If FrameList.IndexOfKey("TPE1") = -1 Then
+                    FrameList.Add("TPE1", strVal)
                 End If
 
                 ReDim bytV1data(29)
@@ -302,7 +302,7 @@ Public Class clsID3TAG
     End Function
 
     Private Function GetFrameLength(ByVal bytData() As Byte) As Integer
-        Return (16384 * bytData(0)) + (16 * 129 * bytData(1)) + (256 * bytData(2)) + bytData(3)
+        Return (16777216 * bytData(0)) + (65536 * bytData(1)) + (256 * bytData(2)) + bytData(3)
     End Function
 
     Private Function GetFrameID(ByVal bytData() As Byte) As String

@@ -303,16 +303,6 @@ Partial Class frmConfig
         Me.pnlViewWindow.Size = New System.Drawing.Size(454, 295)
         Me.pnlViewWindow.TabIndex = 7
         '
-        'nudOpacity
-        '
-        Me.nudOpacity.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.nudOpacity.Location = New System.Drawing.Point(342, 37)
-        Me.nudOpacity.Minimum = New Decimal(New Integer() {50, 0, 0, 0})
-        Me.nudOpacity.Name = "nudOpacity"
-        Me.nudOpacity.Size = New System.Drawing.Size(46, 23)
-        Me.nudOpacity.TabIndex = 2
-        Me.nudOpacity.Value = New Decimal(New Integer() {97, 0, 0, 0})
-        '
         'trbOpacity
         '
         Me.trbOpacity.Location = New System.Drawing.Point(20, 37)
@@ -322,6 +312,16 @@ Partial Class frmConfig
         Me.trbOpacity.Size = New System.Drawing.Size(316, 42)
         Me.trbOpacity.TabIndex = 1
         Me.trbOpacity.Value = 97
+        '
+        'nudOpacity
+        '
+        Me.nudOpacity.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.nudOpacity.Location = New System.Drawing.Point(342, 37)
+        Me.nudOpacity.Minimum = New Decimal(New Integer() {50, 0, 0, 0})
+        Me.nudOpacity.Name = "nudOpacity"
+        Me.nudOpacity.Size = New System.Drawing.Size(46, 23)
+        Me.nudOpacity.TabIndex = 2
+        Me.nudOpacity.Value = New Decimal(New Integer() {97, 0, 0, 0})
         '
         'lblTextOpacity
         '

@@ -76,12 +76,9 @@ Public Class frmConfig
             Dim strFontSize As String = .GetStringValue
             .Key = "FontStyle"
             Dim strFontStyle As String = .GetStringValue
-            ' The 12 pt size and style 0 defaults apply only when a font name is stored.
-            If strFontName.Equals(String.Empty) Then
-            Else
-                If strFontSize = String.Empty Then strFontSize = "12"
-                If strFontStyle = String.Empty Then strFontStyle = "0"
-            End If
+            ' The 12 pt size and style 0 defaults apply whenever no size or style is stored.
+            If strFontSize = String.Empty Then strFontSize = "12"
+            If strFontStyle = String.Empty Then strFontStyle = "0"
             ' CInt rounds a fractional stored size to whole points.
             lblListPreview.Font = New Font(strFontName _
                                        , CInt(strFontSize) _
@@ -117,11 +114,8 @@ Public Class frmConfig
             strFontSize = .GetStringValue
             .Key = "FontStyle"
             strFontStyle = .GetStringValue
-            If strFontName.Equals(String.Empty) Then
-            Else
-                If strFontSize = String.Empty Then strFontSize = "12"
-                If strFontStyle = String.Empty Then strFontStyle = "0"
-            End If
+            If strFontSize = String.Empty Then strFontSize = "12"
+            If strFontStyle = String.Empty Then strFontStyle = "0"
             lblTreePreview.Font = New Font(strFontName _
                                        , CInt(strFontSize) _
                                        , CType(strFontStyle, FontStyle) _
@@ -168,10 +162,12 @@ Public Class frmConfig
             End If
 
             ' Rules are read as TAG_nn, TEXT_nn, CONT_nn with a two-digit index, e.g. index 3
-            ' gives "TAG_03". Reading stops at the first empty TAG key, so a gap ends the list.
-            ' The Count key is not read.
+            ' gives "TAG_03". Reading stops after Count, the last index, or at the first empty TAG
+            ' key, so a gap ends the list.
+            .Key = "Count"
+            Dim intLast As Integer = Val(.GetStringValue)
             Dim aryItems(2) As String
-            Do
+            Do While intCount <= intLast
                 .Key = "TAG_" & intCount.ToString("00")
                 aryItems(0) = .GetStringValue
                 If aryItems(0).Equals(String.Empty) Then Exit Do

@@ -218,12 +218,12 @@ Public Class frmMain
         End If
 
 
+        '設定読込
+        LoadConfig()
+
         'ツリー初期化
         'クラス初期化
         cTF = New clsTreeFolder
-        ' cTF_Selected is called below, and LoadConfig only runs after it. So the first listing at
-        ' startup uses the field defaults: subfolders one level deep, folder rows shown, and no
-        ' skip rules. The saved List and NoPlayList settings are not used for it.
         With cTF
             .TreeView = Me.trvDir
             .ImageList = Me.ilsIcon
@@ -245,9 +245,6 @@ Public Class frmMain
             'これでとりあえず保存パスを呼び出し
             cTF_Selected(cTF.SelectPath)
         End With
-
-        '設定読込
-        LoadConfig()
 
     End Sub
 
@@ -707,7 +704,7 @@ Public Class frmMain
         End With
 
         ' Name holds the full path and is the key that IndexOfKey looks up for playing and queued
-        ' songs. Tag holds the folder, which the filename skip rule tests.
+        ' songs. Tag holds the folder.
         Dim LVI As New ListViewItem(saSubItems)
         'パス入れるよ
         LVI.Tag = FileInfo.DirectoryName
@@ -871,6 +868,10 @@ Public Class frmMain
             I = 0
         End If
 
+        If Me.ltvFile.Items.Item(I).Name.ToString.Chars(0) = "@" Then
+            I += 1
+        End If
+
         If blnNoPlayList Then
             I = CheckNoPlayList(I)
         End If
@@ -882,7 +883,6 @@ Public Class frmMain
     'ダブルクリックでストリーム開いて再生開始
     Private Sub ltvFile_DoubleClick1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ltvFile.DoubleClick
         Dim I As Integer
-        Dim I2 As Integer
 
         For I = 0 To Me.ltvFile.Items.Count - 1
             If Me.ltvFile.Items(I).Selected = True Then
@@ -895,6 +895,13 @@ Public Class frmMain
             '強制表示フォルダーはよけい
             Exit Sub
         End If
+
+        PlayRow(I)
+    End Sub
+
+    '指定行を再生して次の曲を設定
+    Private Sub PlayRow(ByVal I As Integer)
+        Dim I2 As Integer
 
         'ここでキャッチとか厳しいか！！？】
 
@@ -931,6 +938,48 @@ Public Class frmMain
 
         NextIndex(I2)
 
+    End Sub
+
+    '再生ボタン：選択している曲
+    Private Sub tsbPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbPlay.Click
+        If Me.ltvFile.SelectedItems.Count > 0 Then
+            ltvFile_DoubleClick1(sender, e)
+        End If
+    End Sub
+
+    Private Sub tsbPause_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbPause.Click
+        cMP3Play.Pause()
+    End Sub
+
+    Private Sub tsbStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbStop.Click
+        cMP3Play.PlayStop()
+    End Sub
+
+    '次曲：予約済みの曲
+    Private Sub tsbNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbNext.Click
+        Dim I As Integer = Me.ltvFile.Items.IndexOfKey(strNextFilePath)
+        If I > -1 Then
+            PlayRow(I)
+        End If
+    End Sub
+
+    '前曲：強制表示フォルダーはよけて、最初なら最後へ
+    Private Sub tsbBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbBack.Click
+        Dim I As Integer = Me.ltvFile.Items.IndexOfKey(strPlayFilePath)
+        If Me.ltvFile.Items.Count = 0 Then
+            Exit Sub
+        End If
+        Do
+            I -= 1
+            If I < 0 Then
+                I = Me.ltvFile.Items.Count - 1
+            End If
+        Loop While Me.ltvFile.Items.Item(I).Name.ToString.Chars(0) = "@"
+        PlayRow(I)
+    End Sub
+
+    Private Sub tsmExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmExit.Click
+        Me.Close()
     End Sub
 
     '手動クリックイベント主にトラックバー
@@ -989,8 +1038,8 @@ Public Class frmMain
         Dim strTitle As String
         Dim strFull As String
 
-        strTitle = Me.ltvFile.Items.Item(intIndex).SubItems(intTitleIndex).ToString
-        strFull = Me.ltvFile.Items.Item(intIndex).Tag
+        strTitle = Me.ltvFile.Items.Item(intIndex).SubItems(intTitleIndex).Text
+        strFull = Me.ltvFile.Items.Item(intIndex).Name
 
         ' LoadConfig sizes this array as Count+1, so the slot after the last rule that was read
         ' keeps TEXT = Nothing. A filename-type check on that slot stops the loop, and TAGTYPE
@@ -1002,8 +1051,7 @@ Public Class frmMain
                         Exit For
                     End If
                     ' A rule fires when "contains TEXT" equals CONTAIN. For example, with CONTAIN
-                    ' False and TEXT "live", every row whose Tag lacks "live" is skipped. For song
-                    ' rows the Tag is the folder path, not the file name.
+                    ' False and TEXT "live", every row whose full path (Name) lacks "live" is skipped.
                     If strFull.Contains(struNoPlayList(I).TEXT) = struNoPlayList(I).CONTAIN Then
                         flgResult = True
                     End If
