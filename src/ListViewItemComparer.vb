@@ -20,8 +20,8 @@ Public Class ListViewItemComparer
         Dim LVIY As ListViewItem = CType(y, ListViewItem)
 
         If Not blnNoDir Then
-            'フォルダ単位でまとめる
-            Compare = String.CompareOrdinal(CStr(LVIX.Tag), CStr(LVIY.Tag))
+            'フォルダ単位でまとめる（フォルダ行のTagは末尾に区切り文字が付くことがある）
+            Compare = String.CompareOrdinal(CStr(LVIX.Tag).TrimEnd("\"c, "/"c), CStr(LVIY.Tag).TrimEnd("\"c, "/"c))
             If Compare <> 0 Then Return Compare
             If LVIX.Name.StartsWith("@") <> LVIY.Name.StartsWith("@") Then
                 Return IIf(LVIX.Name.StartsWith("@"), -1, 1)

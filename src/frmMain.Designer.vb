@@ -86,6 +86,9 @@ Partial Class frmMain
         '
         Me.tscToolStrip.TopToolStripPanel.Controls.Add(Me.mnuFile)
         Me.tscToolStrip.TopToolStripPanel.Controls.Add(Me.tlsPlay)
+        ' Both rows, menu and toolbar: Mono's ToolStripPanel sizes itself to the first row only.
+        Me.tscToolStrip.TopToolStripPanel.AutoSize = False
+        Me.tscToolStrip.TopToolStripPanel.Size = New System.Drawing.Size(621, 49)
         '
         'sspStatus
         '

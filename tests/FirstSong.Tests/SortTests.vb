@@ -7,7 +7,8 @@ Public Class SortTests
         Directory.CreateDirectory(Path.Combine(strDir, "sub"))
         WriteMp3(Path.Combine(strDir, "sub", "3.mp3"), 100000, "TIT2", "C")
         WriteMp3(Path.Combine(strDir, "sub", "4.mp3"), 100000, "TIT2", "D")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
+        ' Saved as SaveIni saves a folder picked in the tree, with a separator at the end.
+        ResetIni("Tree/Path", "/tmp\" & Path.GetFileName(strDir) & "\", "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         Dim f As frmMain = OpenMain()
         Dim ltvFile As ListView = Ctl(Of ListView)(f, "ltvFile")
 
