@@ -24,7 +24,7 @@ Public Class ListViewItemComparer
             Compare = String.CompareOrdinal(CStr(LVIX.Tag).TrimEnd("\"c, "/"c), CStr(LVIY.Tag).TrimEnd("\"c, "/"c))
             If Compare <> 0 Then Return Compare
             If LVIX.Name.StartsWith("@") <> LVIY.Name.StartsWith("@") Then
-                Return IIf(LVIX.Name.StartsWith("@"), -1, 1)
+                Return If(LVIX.Name.StartsWith("@"), -1, 1)
             End If
         End If
 

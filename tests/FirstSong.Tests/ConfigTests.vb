@@ -31,9 +31,7 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub OkSavesEverySettingAndMainWindowAppliesIt()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "live.mp3"), 100000, "TIT2", "Live Song")
-        WriteMp3(Path.Combine(strDir, "studio.mp3"), 100000, "TIT2", "Studio")
+        Dim strDir As String = SongDir(100000, "live.mp3", "Live Song", "studio.mp3", "Studio")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
         Dim f As frmMain = OpenMain()
         InDialog(f, Sub(dlg)

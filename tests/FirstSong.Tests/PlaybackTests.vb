@@ -14,9 +14,7 @@ Public Class PlaybackTests
 
     <Fact>
     Public Sub DoubleClickPlaysRowAndQueuesNext()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 100000, "TIT2", "One")
-        WriteMp3(Path.Combine(strDir, "b.mp3"), 100000, "TIT2", "Two")
+        Dim strDir As String = SongDir(100000, "a.mp3", "One", "b.mp3", "Two")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
         Dim f As frmMain = OpenMain()
 
@@ -35,10 +33,7 @@ Public Class PlaybackTests
 
     <Fact>
     Public Sub EndOfSongPlaysNextRowSteppingOverFolderRowAndWrapping()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 1500, "TIT2", "Top")
-        Directory.CreateDirectory(Path.Combine(strDir, "sub"))
-        WriteMp3(Path.Combine(strDir, "sub", "b.mp3"), 1500, "TIT2", "Inner")
+        Dim strDir As String = SongDir(1500, "a.mp3", "Top", "sub/b.mp3", "Inner")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         Dim f As frmMain = OpenMain()
         Assert.Equal({"@", "Top", "@", "Inner"}, Rows(f))
@@ -53,8 +48,7 @@ Public Class PlaybackTests
 
     <Fact>
     Public Sub DraggingSeekBarSeeks()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 100000, "TIT2", "One")
+        Dim strDir As String = SongDir(100000, "a.mp3", "One")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
         Dim f As frmMain = OpenMain()
         DoubleClick(f, "One")
@@ -74,9 +68,7 @@ Public Class PlaybackTests
     ''' <summary>With one rule in force, plays strPlay and returns the title queued after it;
     ''' the only other row is "Studio" (studio.mp3) or "Live Song" (live.mp3).</summary>
     Private Function QueuedWithRule(strTag As String, strText As String, strCont As String, strPlay As String) As String
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "live.mp3"), 100000, "TIT2", "Live Song")
-        WriteMp3(Path.Combine(strDir, "studio.mp3"), 100000, "TIT2", "Studio")
+        Dim strDir As String = SongDir(100000, "live.mp3", "Live Song", "studio.mp3", "Studio")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "NoPlayList/ENABLE", "1", "NoPlayList/Count", "0",
                  "NoPlayList/TAG_00", strTag, "NoPlayList/TEXT_00", strText, "NoPlayList/CONT_00", strCont)
         Dim f As frmMain = OpenMain()

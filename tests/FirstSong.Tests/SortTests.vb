@@ -1,14 +1,9 @@
 Public Class SortTests
     <Fact>
     Public Sub ColumnClickSortsWithinFoldersAndQueuesNoFolderRow()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "1.mp3"), 100000, "TIT2", "B")
-        WriteMp3(Path.Combine(strDir, "2.mp3"), 100000, "TIT2", "A")
-        Directory.CreateDirectory(Path.Combine(strDir, "sub"))
-        WriteMp3(Path.Combine(strDir, "sub", "3.mp3"), 100000, "TIT2", "C")
-        WriteMp3(Path.Combine(strDir, "sub", "4.mp3"), 100000, "TIT2", "D")
+        Dim strDir As String = SongDir(100000, "1.mp3", "B", "2.mp3", "A", "sub/3.mp3", "C", "sub/4.mp3", "D")
         ' Saved as SaveIni saves a folder picked in the tree, with a separator at the end.
-        ResetIni("Tree/Path", "/tmp\" & Path.GetFileName(strDir) & "\", "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
+        ResetIni("Tree/Path", SavedPath(strDir), "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         Dim f As frmMain = OpenMain()
         Dim ltvFile As ListView = Ctl(Of ListView)(f, "ltvFile")
 

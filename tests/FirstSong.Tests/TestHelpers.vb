@@ -23,10 +23,26 @@ Module TestHelpers
         Return cRWini.GetStringValue()
     End Function
 
-    ''' <summary>A fresh, empty folder for one test.</summary>
+    ''' <summary>A fresh, empty folder for one test, in this folder.</summary>
     Public Function NewMusicDir() As String
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "fs-test-" & Guid.NewGuid().ToString("N"))
+        Dim strDir As String = Path.Combine(Application.StartupPath, "music", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strDir)
+        Return strDir
+    End Function
+
+    ''' <summary>A folder's path as SaveIni saves one picked in the tree, e.g. "/a\b\".</summary>
+    Public Function SavedPath(strDir As String) As String
+        Return "/" & strDir.Substring(1).Replace("/"c, "\"c) & "\"
+    End Function
+
+    ''' <summary>A fresh folder of songs, each given as its path in the folder and its title.</summary>
+    Public Function SongDir(size As Integer, ParamArray fileTitles() As String) As String
+        Dim strDir As String = NewMusicDir()
+        For I As Integer = 0 To fileTitles.Length - 1 Step 2
+            Dim strFile As String = Path.Combine(strDir, fileTitles(I))
+            Directory.CreateDirectory(Path.GetDirectoryName(strFile))
+            WriteMp3(strFile, size, "TIT2", fileTitles(I + 1))
+        Next
         Return strDir
     End Function
 

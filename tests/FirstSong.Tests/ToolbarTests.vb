@@ -1,10 +1,7 @@
 Public Class ToolbarTests
     <Fact>
     Public Sub NextAndBackStepOverFolderRowsAndWrap()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 100000, "TIT2", "Top")
-        Directory.CreateDirectory(Path.Combine(strDir, "sub"))
-        WriteMp3(Path.Combine(strDir, "sub", "b.mp3"), 100000, "TIT2", "Inner")
+        Dim strDir As String = SongDir(100000, "a.mp3", "Top", "sub/b.mp3", "Inner")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         Dim f As frmMain = OpenMain()
         PlaybackTests.DoubleClick(f, "Top")
@@ -25,8 +22,7 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub PlayPlaysSelectedRowAndPauseAndStopHalt()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 100000, "TIT2", "One")
+        Dim strDir As String = SongDir(100000, "a.mp3", "One")
         ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
         Dim f As frmMain = OpenMain()
         Dim trbTime As TrackBar = Ctl(Of TrackBar)(f, "trbTime")

@@ -11,8 +11,7 @@ Public Class TreeTests
 
     <Fact>
     Public Sub ExpandingAndSelectingAFolderListsItsSongs()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 3000, "TIT2", "Found")
+        Dim strDir As String = SongDir(3000, "a.mp3", "Found")
         ResetIni("Tree/Path", NewMusicDir())
         Dim f As frmMain = OpenMain()
         Assert.Empty(Rows(f))
@@ -20,17 +19,16 @@ Public Class TreeTests
         Ctl(Of TreeView)(f, "trvDir").SelectedNode = NodeOf(f, strDir)
         Assert.Equal({"Found"}, Rows(f))
         f.Close()
-        Assert.Equal("/tmp\" & Path.GetFileName(strDir) & "\", GetIni("Tree", "Path"))
+        Assert.Equal(SavedPath(strDir), GetIni("Tree", "Path"))
     End Sub
 
     <Fact>
     Public Sub StartWithSavedBackslashPathListsIt()
-        Dim strDir As String = NewMusicDir()
-        WriteMp3(Path.Combine(strDir, "a.mp3"), 3000, "TIT2", "Restored")
-        ResetIni("Tree/Path", "/tmp\" & Path.GetFileName(strDir) & "\")
+        Dim strDir As String = SongDir(3000, "a.mp3", "Restored")
+        ResetIni("Tree/Path", SavedPath(strDir))
         Dim f As frmMain = OpenMain()
         Assert.Equal({"Restored"}, Rows(f))
-        Assert.True(Ctl(Of TreeView)(f, "trvDir").Nodes("/").Nodes("tmp").IsExpanded)
+        Assert.True(NodeOf(f, Path.GetDirectoryName(strDir)).IsExpanded)
         f.Close()
     End Sub
 End Class
