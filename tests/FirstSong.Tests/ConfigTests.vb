@@ -32,8 +32,7 @@ Public Class ConfigTests
     <Fact>
     Public Sub OkSavesEverySettingAndMainWindowAppliesIt()
         Dim strDir As String = SongDir(100000, "live.mp3", "Live Song", "studio.mp3", "Studio")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000")
         InDialog(f, Sub(dlg)
                         Assert.Equal(12.0F, Ctl(Of Label)(dlg, "lblListPreview").Font.Size)
                         AddRule(dlg, "タイトル", "Live", "含む")
@@ -57,8 +56,7 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub CancelLeavesFileUnchanged()
-        ResetIni("Tree/Path", NewMusicDir())
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(NewMusicDir())
         Dim strBefore As String = Nothing
         InDialog(f, Sub(dlg)
                         strBefore = File.ReadAllText(IniPath)
@@ -72,8 +70,7 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub AddingRuleNeedsAllThreeFields()
-        ResetIni("Tree/Path", NewMusicDir())
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(NewMusicDir())
         InDialog(f, Sub(dlg)
                         Dim lstNoPlayList As ListView = Ctl(Of ListView)(dlg, "lstNoPlayList")
                         AddRule(dlg, "", "live", "")
@@ -88,10 +85,9 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub DeletedRuleStaysDeleted()
-        ResetIni("Tree/Path", NewMusicDir(), "NoPlayList/Count", "1",
-                 "NoPlayList/TAG_00", "ファイル名", "NoPlayList/TEXT_00", "gone", "NoPlayList/CONT_00", "含む",
-                 "NoPlayList/TAG_01", "タイトル", "NoPlayList/TEXT_01", "kept", "NoPlayList/CONT_01", "含む")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(NewMusicDir(), "NoPlayList/Count", "1",
+                                    "NoPlayList/TAG_00", "ファイル名", "NoPlayList/TEXT_00", "gone", "NoPlayList/CONT_00", "含む",
+                                    "NoPlayList/TAG_01", "タイトル", "NoPlayList/TEXT_01", "kept", "NoPlayList/CONT_01", "含む")
         InDialog(f, Sub(dlg)
                         Dim lstNoPlayList As ListView = Ctl(Of ListView)(dlg, "lstNoPlayList")
                         lstNoPlayList.Items(0).Selected = True

@@ -15,8 +15,7 @@ Public Class PlaybackTests
     <Fact>
     Public Sub DoubleClickPlaysRowAndQueuesNext()
         Dim strDir As String = SongDir(100000, "a.mp3", "One", "b.mp3", "Two")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000")
 
         DoubleClick(f, "One")
         Assert.Equal("One", Status(f))
@@ -34,8 +33,7 @@ Public Class PlaybackTests
     <Fact>
     Public Sub EndOfSongPlaysNextRowSteppingOverFolderRowAndWrapping()
         Dim strDir As String = SongDir(1500, "a.mp3", "Top", "sub/b.mp3", "Inner")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         Assert.Equal({"@", "Top", "@", "Inner"}, Rows(f))
 
         DoubleClick(f, "Top")
@@ -49,8 +47,7 @@ Public Class PlaybackTests
     <Fact>
     Public Sub DraggingSeekBarSeeks()
         Dim strDir As String = SongDir(100000, "a.mp3", "One")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000")
         DoubleClick(f, "One")
         Dim trbTime As TrackBar = Ctl(Of TrackBar)(f, "trbTime")
         WaitFor(Function() trbTime.Maximum = 100000)
@@ -69,9 +66,8 @@ Public Class PlaybackTests
     ''' the only other row is "Studio" (studio.mp3) or "Live Song" (live.mp3).</summary>
     Private Function QueuedWithRule(strTag As String, strText As String, strCont As String, strPlay As String) As String
         Dim strDir As String = SongDir(100000, "live.mp3", "Live Song", "studio.mp3", "Studio")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "NoPlayList/ENABLE", "1", "NoPlayList/Count", "0",
-                 "NoPlayList/TAG_00", strTag, "NoPlayList/TEXT_00", strText, "NoPlayList/CONT_00", strCont)
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000", "NoPlayList/ENABLE", "1", "NoPlayList/Count", "0",
+                                    "NoPlayList/TAG_00", strTag, "NoPlayList/TEXT_00", strText, "NoPlayList/CONT_00", strCont)
         DoubleClick(f, strPlay)
         QueuedWithRule = Queued(f)
         f.Close()

@@ -3,8 +3,7 @@ Public Class SortTests
     Public Sub ColumnClickSortsWithinFoldersAndQueuesNoFolderRow()
         Dim strDir As String = SongDir(100000, "1.mp3", "B", "2.mp3", "A", "sub/3.mp3", "C", "sub/4.mp3", "D")
         ' Saved as SaveIni saves a folder picked in the tree, with a separator at the end.
-        ResetIni("Tree/Path", SavedPath(strDir), "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(SavedPath(strDir), "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         Dim ltvFile As ListView = Ctl(Of ListView)(f, "ltvFile")
 
         Raise(ltvFile, "ColumnClick", New ColumnClickEventArgs(0))

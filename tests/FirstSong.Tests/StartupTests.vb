@@ -8,25 +8,21 @@ Public Class StartupTests
         WriteMp3(Path.Combine(strDir, "b.mp3"), 3072)
         Directory.CreateDirectory(Path.Combine(strDir, "sub"))
         WriteMp3(Path.Combine(strDir, "sub", "c.mp3"), 3000, "TIT2", "Deep")
-        ResetIni("Tree/Path", strDir)
-
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir)
         Dim LVI As ListViewItem = Ctl(Of ListView)(f, "ltvFile").Items(Path.Combine(strDir, "b.mp3"))
         Assert.Equal({"b.mp3", "", "", "3"}, LVI.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
         Assert.Equal("ミク", Ctl(Of ListView)(f, "ltvFile").Items(Path.Combine(strDir, "a.mp3")).SubItems(1).Text)
         Assert.Equal({"b.mp3", "初音の歌"}, Rows(f).OrderBy(Function(s) s))
         f.Close()
 
-        SetIni("List", "ShowSubDir", "1")
-        f = OpenMain()
+        f = OpenMain(strDir, "List/ShowSubDir", "1")
         Assert.Equal({"b.mp3", "Deep", "初音の歌"}, Rows(f).OrderBy(Function(s) s))
         f.Close()
     End Sub
 
     <Fact>
     Public Sub ClosingWritesLayoutBack()
-        ResetIni("Tree/Path", NewMusicDir(), "Window/Width", "700", "List/ColumWidth_01", "90")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(NewMusicDir(), "Window/Width", "700", "List/ColumWidth_01", "90")
         Assert.Equal(700, f.Width)
         Assert.Equal(90, Ctl(Of ListView)(f, "ltvFile").Columns(1).Width)
         f.Width = 650

@@ -74,8 +74,11 @@ Module TestHelpers
         Return b.ToArray()
     End Function
 
-    ''' <summary>Opens the main window as the program does, and waits until it has loaded.</summary>
-    Public Function OpenMain() As frmMain
+    ''' <summary>Starts from the shipped settings with strDir as the saved folder and each
+    ''' "Section/Key", value pair set, then opens the main window as the program does and waits
+    ''' until it has loaded.</summary>
+    Public Function OpenMain(strDir As String, ParamArray pairs() As String) As frmMain
+        ResetIni({"Tree/Path", strDir}.Concat(pairs).ToArray())
         Dim f As New frmMain()
         f.Show()
         Pump(100)

@@ -2,8 +2,7 @@ Public Class ToolbarTests
     <Fact>
     Public Sub NextAndBackStepOverFolderRowsAndWrap()
         Dim strDir As String = SongDir(100000, "a.mp3", "Top", "sub/b.mp3", "Inner")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000", "List/ShowSubDir", "1", "List/ShowDir", "1")
         PlaybackTests.DoubleClick(f, "Top")
 
         Button(f, "tsbNext").PerformClick()
@@ -23,8 +22,7 @@ Public Class ToolbarTests
     <Fact>
     Public Sub PlayPlaysSelectedRowAndPauseAndStopHalt()
         Dim strDir As String = SongDir(100000, "a.mp3", "One")
-        ResetIni("Tree/Path", strDir, "etc/Freq", "1000")
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(strDir, "etc/Freq", "1000")
         Dim trbTime As TrackBar = Ctl(Of TrackBar)(f, "trbTime")
         Ctl(Of ListView)(f, "ltvFile").Items(0).Selected = True
         Button(f, "tsbPlay").PerformClick()
@@ -44,8 +42,7 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub ExitClosesWindowAndSavesSettings()
-        ResetIni("Tree/Path", NewMusicDir())
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(NewMusicDir())
         Dim tsmFile As ToolStripMenuItem = Ctl(Of MenuStrip)(f, "mnuFile").Items("tsmFile")
         tsmFile.DropDownItems("tsmExit").PerformClick()
         Assert.True(f.IsDisposed)

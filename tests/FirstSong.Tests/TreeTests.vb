@@ -12,8 +12,7 @@ Public Class TreeTests
     <Fact>
     Public Sub ExpandingAndSelectingAFolderListsItsSongs()
         Dim strDir As String = SongDir(3000, "a.mp3", "Found")
-        ResetIni("Tree/Path", NewMusicDir())
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(NewMusicDir())
         Assert.Empty(Rows(f))
 
         Ctl(Of TreeView)(f, "trvDir").SelectedNode = NodeOf(f, strDir)
@@ -25,8 +24,7 @@ Public Class TreeTests
     <Fact>
     Public Sub StartWithSavedBackslashPathListsIt()
         Dim strDir As String = SongDir(3000, "a.mp3", "Restored")
-        ResetIni("Tree/Path", SavedPath(strDir))
-        Dim f As frmMain = OpenMain()
+        Dim f As frmMain = OpenMain(SavedPath(strDir))
         Assert.Equal({"Restored"}, Rows(f))
         Assert.True(NodeOf(f, Path.GetDirectoryName(strDir)).IsExpanded)
         f.Close()
