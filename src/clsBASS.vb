@@ -70,6 +70,7 @@ Public Class clsBASS
     Private PlayIndex As Integer = 0
     Private NextIndex As Integer = 1
     Private NextFlag As Boolean = False
+    Private FinishFlag As Boolean = False
     ''' <summary>
     ''' Two stream slots, 0 and 1, swapped between current and next; a value of 0 means the slot is
     ''' empty.
@@ -159,10 +160,11 @@ Public Class clsBASS
     End Function
     Public Function Play() As MP3PlayErr
         Me.pTimer.Stop()
+        Me.FinishFlag = False
         Dim OldPlay As Integer = Me.strm(Me.PlayIndex)
         Me.strm(Me.PlayIndex) = BASS_StreamCreateFile(0, Me.FullPath, 0, 0, 0)
         ' The end sync runs on the engine's own thread, not the UI thread. So LoopSyncProc must
-        ' not touch controls; it only sets NextFlag.
+        ' not touch controls; it only sets NextFlag or FinishFlag.
         BASS_ChannelSetSync(Me.strm(Me.PlayIndex), BASS_SYNC_ATYPE.BASS_SYNC_END Or BASS_SYNC_ATYPE.BASS_SYNC_MIXTIME, 1, 0, dlg, 0)
         ' The new stream starts before the old one is stopped and freed. On failure the old stream
         ' is still freed and the slot is left at 0.
@@ -189,13 +191,13 @@ Public Class clsBASS
     Public Sub LoopSyncProc(ByVal handle As Integer, ByVal channel As Integer, ByVal data As Integer, ByVal user As Integer)
         'strm 停止時に再生
         Me.NextIndex = System.Math.Abs(Me.PlayIndex - 1)
-        ' With no next path the slot is not reassigned. PlayFinish is raised only if that slot
-        ' already holds 0.
+        ' With no next path the slot is not reassigned. Only if that slot already holds 0,
+        ' FinishFlag hands PlayFinish to the UI thread, where the next timer tick raises it.
         If Me.pNEXTPath.Equals(String.Empty) Then
         Else
             Me.strm(Me.NextIndex) = BASS_StreamCreateFile(0, Me.pNEXTPath, 0, 0, 0)
         End If
-        If Me.strm(Me.NextIndex) = 0 Then RaiseEvent PlayFinish() : Exit Sub
+        If Me.strm(Me.NextIndex) = 0 Then Me.FinishFlag = True : Exit Sub
         BASS_ChannelPlay(Me.strm(Me.NextIndex), 0)
         BASS_ChannelSetSync(Me.strm(Me.NextIndex), BASS_SYNC_ATYPE.BASS_SYNC_END Or BASS_SYNC_ATYPE.BASS_SYNC_MIXTIME, 1, 0, dlg, 0)
         ' Hands the switch to the UI thread, where the next timer tick raises NextPlay, up to 50
@@ -221,9 +223,11 @@ Public Class clsBASS
         Dim intPos As Integer = BASS_ChannelGetPosition(Me.strm(Me.PlayIndex))
         Dim intEnd As Integer = BASS_ChannelGetLength(Me.strm(Me.PlayIndex))
         RaiseEvent ChangeTime(intPos, intEnd)
-        ' Position and length are compared as reported by the engine. PlayFinish fires only on an
-        ' exact match.
-        If intPos = intEnd Then
+        ' Position and length are compared as reported by the engine. PlayFinish fires on an exact
+        ' match with no next path, or once the end sync found no next stream, and only once: the
+        ' timer then stops until the next Play.
+        If Me.FinishFlag Or (intPos = intEnd And Me.pNEXTPath.Equals(String.Empty)) Then
+            Me.pTimer.Stop()
             RaiseEvent PlayFinish()
         End If
     End Sub

@@ -92,7 +92,8 @@ Public Class clsID3TAG
                 br.Position = 10 + iOffset
 
                 Do While (br.Position < (iTagLen + 10 + iOffset))
-                    br.Read(bytData, 0, bytData.Length)
+                    ' A tag cut short by the end of the file ends reading, as padding does.
+                    If br.Read(bytData, 0, bytData.Length) < bytData.Length Then Exit Do
 
                     ' An all-zero frame header is padding, so reading stops there.
                     If CheckFrameHeader(bytData) = False Then
@@ -275,7 +276,7 @@ Public Class clsID3TAG
             br.Close()
         End Try
 
-        Return False
+        Return FrameList.Count > 0
     End Function
 
     ''' <summary>

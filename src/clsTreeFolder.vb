@@ -242,12 +242,13 @@ Public Class clsTreeFolder
         objTreeView.EndUpdate()
 
         ' Path looks like "C:\Windows\System32". A part matching no child yields Nothing, and a
-        ' further part then throws. On Unix "/" splits like "\" and the first, empty part is the "/" root.
+        ' further part then returns False. On Unix "/" splits like "\" and the first, empty part is the "/" root.
         aryPath = Path.Replace(IO.Path.DirectorySeparatorChar, "\"c).Split("\"c)
         If aryPath(0) = String.Empty Then aryPath(0) = IO.Path.DirectorySeparatorChar
         ChildNode = objTreeView.Nodes(aryPath(0))
 
         For iCount = 1 To aryPath.Length - 1
+            If IsNothing(ChildNode) Then Return False
             'サブディレクトリの設定
             ChildNode.Expand()
             ChildNode = ChildNode.Nodes(aryPath(iCount))

@@ -308,8 +308,8 @@ Public Class frmConfig
 
 
         With dlgColor
-            .CustomColors = {lblTreePreview.ForeColor.R + 255 * lblTreePreview.ForeColor.G + 65535 * lblTreePreview.ForeColor.B}
-            .CustomColors = {lblTreePreview.BackColor.R + 255 * lblTreePreview.BackColor.G + 65535 * lblTreePreview.BackColor.B}
+            .CustomColors = {lblTreePreview.ForeColor.R + 256 * lblTreePreview.ForeColor.G + 65536 * lblTreePreview.ForeColor.B, _
+                             lblTreePreview.BackColor.R + 256 * lblTreePreview.BackColor.G + 65536 * lblTreePreview.BackColor.B}
             .Color = lblTreePreview.ForeColor
             If .ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
             lblTreePreview.ForeColor = .Color
@@ -323,8 +323,8 @@ Public Class frmConfig
         Handles btnTreeBackColor.Click
 
         With dlgColor
-            .CustomColors = {lblTreePreview.ForeColor.R + 255 * lblTreePreview.ForeColor.G + 65535 * lblTreePreview.ForeColor.B}
-            .CustomColors = {lblTreePreview.BackColor.R + 255 * lblTreePreview.BackColor.G + 65535 * lblTreePreview.BackColor.B}
+            .CustomColors = {lblTreePreview.ForeColor.R + 256 * lblTreePreview.ForeColor.G + 65536 * lblTreePreview.ForeColor.B, _
+                             lblTreePreview.BackColor.R + 256 * lblTreePreview.BackColor.G + 65536 * lblTreePreview.BackColor.B}
             .Color = lblTreePreview.BackColor
             If .ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
             lblTreePreview.BackColor = .Color
@@ -404,8 +404,8 @@ Public Class frmConfig
 
 
         With dlgColor
-            .CustomColors = {lblListPreview.ForeColor.R + 255 * lblListPreview.ForeColor.G + 65535 * lblListPreview.ForeColor.B}
-            .CustomColors = {lblListPreview.BackColor.R + 255 * lblListPreview.BackColor.G + 65535 * lblListPreview.BackColor.B}
+            .CustomColors = {lblListPreview.ForeColor.R + 256 * lblListPreview.ForeColor.G + 65536 * lblListPreview.ForeColor.B, _
+                             lblListPreview.BackColor.R + 256 * lblListPreview.BackColor.G + 65536 * lblListPreview.BackColor.B}
             .Color = lblListPreview.ForeColor
             If .ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
             lblListPreview.ForeColor = .Color
@@ -420,8 +420,8 @@ Public Class frmConfig
 
 
         With dlgColor
-            .CustomColors = {lblListPreview.ForeColor.R + 255 * lblListPreview.ForeColor.G + 65535 * lblListPreview.ForeColor.B}
-            .CustomColors = {lblListPreview.BackColor.R + 255 * lblListPreview.BackColor.G + 65535 * lblListPreview.BackColor.B}
+            .CustomColors = {lblListPreview.ForeColor.R + 256 * lblListPreview.ForeColor.G + 65536 * lblListPreview.ForeColor.B, _
+                             lblListPreview.BackColor.R + 256 * lblListPreview.BackColor.G + 65536 * lblListPreview.BackColor.B}
             .Color = lblListPreview.BackColor
             If .ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
             lblListPreview.BackColor = .Color

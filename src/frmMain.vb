@@ -1031,7 +1031,7 @@ Public Class frmMain
     End Sub
 
     '読飛判定
-    Private Function CheckNoPlayList(ByVal intIndex As Integer) As Integer
+    Private Function CheckNoPlayList(ByVal intIndex As Integer, Optional ByVal intStart As Integer = -1) As Integer
         Dim flgResult As Boolean = False
         Dim I As Integer
         Dim IRev As Integer = intIndex
@@ -1074,8 +1074,10 @@ Public Class frmMain
                 End If
                 ' On a match, moves to the next row, wrapping to 0 and stepping over one folder
                 ' row, then checks again recursively. The returned index is the first row that no
-                ' rule matches.
-                IRev = CheckNoPlayList(intIndex)
+                ' rule matches; when every row matches, the row first checked (intStart) is kept.
+                If intStart = -1 Then intStart = IRev
+                If intIndex = intStart Then Return intStart
+                IRev = CheckNoPlayList(intIndex, intStart)
 
                 Exit For
             End If

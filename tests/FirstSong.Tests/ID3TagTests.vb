@@ -40,6 +40,15 @@ Public Class ID3TagTests
     End Sub
 
     <Fact>
+    Public Sub TagCutShortByEndOfFileEndsReading()
+        Dim bytFile() As Byte = Tag(Frame("TIT2", 0, Text.Encoding.ASCII.GetBytes("Cut")).Concat(Frame("APIC", 0, New Byte(199) {})).ToArray())
+        bytFile(8) = 127
+        Dim tskRead As Task(Of clsID3TAG) = Task.Run(Function() Read(bytFile))
+        Assert.True(tskRead.Wait(5000))
+        Assert.Equal("Cut", tskRead.Result.GetTextFrameData("TIT2"))
+    End Sub
+
+    <Fact>
     Public Sub ReadTagFailsWithoutFile()
         Assert.False(New clsID3TAG With {.FullPATH = ""}.ReadTag())
         Assert.False(New clsID3TAG With {.FullPATH = Path.Combine(NewMusicDir(), "none.mp3")}.ReadTag())

@@ -82,5 +82,21 @@ Public Class PlaybackTests
         Assert.Equal("Live Song", QueuedWithRule("タイトル", "Live", "含まない", "Live Song"))
         ' A rule that the other row does not match leaves it queued.
         Assert.Equal("Live Song", QueuedWithRule("ファイル名", "studio", "含む", "Studio"))
+        ' A rule that every row matches leaves the next row queued.
+        Assert.Equal("Live Song", QueuedWithRule("ファイル名", ".mp3", "含む", "Studio"))
+    End Sub
+
+    <Fact>
+    Public Sub EndWithNothingQueuedRaisesPlayFinishOnceOnUIThread()
+        Dim f As frmMain = OpenMain(SongDir(1500, "a.mp3", "One"), "etc/Freq", "1000")
+        Dim cMP3Play As clsBASS = CType(Field(f, "_cMP3Play"), clsBASS)
+        Dim intThreads As New List(Of Integer)
+        AddHandler cMP3Play.PlayFinish, Sub() intThreads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        DoubleClick(f, "One")
+        ' As picking an empty folder in the tree does.
+        cMP3Play.NextFullPath = String.Empty
+        Pump(1000)
+        Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, intThreads)
+        f.Close()
     End Sub
 End Class

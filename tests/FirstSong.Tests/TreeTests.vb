@@ -29,4 +29,10 @@ Public Class TreeTests
         Assert.True(NodeOf(f, Path.GetDirectoryName(strDir)).IsExpanded)
         f.Close()
     End Sub
+
+    <Fact>
+    Public Sub CreateFailsForPathWithPartNotInTree()
+        Dim cTF As New clsTreeFolder With {.TreeView = New TreeView, .ImageList = New ImageList}
+        Assert.False(cTF.Create(Path.Combine(NewMusicDir(), "..", "none", "x")))
+    End Sub
 End Class
