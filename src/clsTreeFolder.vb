@@ -159,10 +159,6 @@ Public Class clsTreeFolder
         If IsNothing(objTreeView) Then Return False
 
         Dim tmpIcon As System.Drawing.Icon
-        Dim hImg As IntPtr
-
-        Dim FileIndex As Integer
-        Dim hr As Integer
 
         Dim ChildNode As TreeNode
         Dim AddNode As TreeNode
@@ -202,7 +198,7 @@ Public Class clsTreeFolder
             strDrive = strDrive.ToUpper()
             ' The system image index becomes the image key, so drives sharing an icon share one
             ' entry.
-            hImg = clsTreeFolder.SHGetFileInfo(strDrive, _
+            clsTreeFolder.SHGetFileInfo(strDrive, _
                 0, _
                 shfi, _
                 System.Runtime.InteropServices.Marshal.SizeOf(shfi), _
@@ -222,10 +218,10 @@ Public Class clsTreeFolder
 
 
             'Icon情報の開放
-            hr = clsTreeFolder.DestroyIcon(shfi.hIcon)
+            clsTreeFolder.DestroyIcon(shfi.hIcon)
 
             'コントロール一覧に追加
-            strNodeName = strDrive.ToString.Replace("\", String.Empty)
+            strNodeName = strDrive.Replace("\", String.Empty)
             With objTreeView
                 AddNode = .Nodes.Add(strNodeName, shfi.szDisplayName)
                 AddNode.Nodes.Add(DUMMY, DUMMY)
@@ -273,12 +269,9 @@ Public Class clsTreeFolder
     Private Sub SetSubDir(ByVal ParentNode As TreeNode)
         'objTreeViewに割り当てられたディレクトリ情報を表示する
         Dim di As System.IO.DirectoryInfo
-        Dim Sorter As Object
         Dim AddNode As TreeNode
         Dim tmpIcon As System.Drawing.Icon
-        Dim hImg As IntPtr
         Dim shfi As SHFILEINFO = New SHFILEINFO()
-        Dim hr As Integer
         Dim strCloseIcon As String = ""
         Dim strOpenIcon As String = ""
 
@@ -296,9 +289,8 @@ Public Class clsTreeFolder
             strOpenIcon = ""
 
             'SubDirectory配下をソートしながら取得
-            dirs = CType(di.GetDirectories(), System.IO.DirectoryInfo())
-            Sorter = New DirSorter()
-            Array.Sort(dirs, CType(Sorter, System.Collections.IComparer))
+            dirs = di.GetDirectories()
+            Array.Sort(dirs, New DirSorter())
 
             objTreeView.BeginUpdate()
             For Each dirSub As System.IO.DirectoryInfo In dirs
@@ -317,7 +309,7 @@ Public Class clsTreeFolder
                     Case DisplayIconMode.All
                         ' Two lookups give the closed and the open icon, each keyed by its system
                         ' image index.
-                        hImg = clsTreeFolder.SHGetFileInfo(dirSub.FullName, _
+                        clsTreeFolder.SHGetFileInfo(dirSub.FullName, _
                             0, _
                             shfi, _
                             System.Runtime.InteropServices.Marshal.SizeOf(shfi), _
@@ -331,9 +323,9 @@ Public Class clsTreeFolder
                         End If
 
                         'Icon情報開放("Shell32.dllをロードしない場合最初にここで例外発生しました")
-                        hr = clsTreeFolder.DestroyIcon(shfi.hIcon)
+                        clsTreeFolder.DestroyIcon(shfi.hIcon)
 
-                        hImg = clsTreeFolder.SHGetFileInfo(dirSub.FullName, _
+                        clsTreeFolder.SHGetFileInfo(dirSub.FullName, _
                             0, _
                             shfi, _
                             System.Runtime.InteropServices.Marshal.SizeOf(shfi), _
@@ -347,7 +339,7 @@ Public Class clsTreeFolder
                         End If
 
                         'Icon情報の開放(しないと参照を開放する必要がつらそう)
-                        hr = clsTreeFolder.DestroyIcon(shfi.hIcon)
+                        clsTreeFolder.DestroyIcon(shfi.hIcon)
 
                 End Select
 
@@ -394,7 +386,7 @@ Public Class clsTreeFolder
                 strIcon = strSysPath & "\Shell32.dll,3"        'Win9x用(SHELIC32.dllもあり)
             End If
 
-            aryIcon = strIcon.Split(CType(",", Char))
+            aryIcon = strIcon.Split(","c)
 
             'アイコンのロード
             clsTreeFolder.ExtractIconEx(aryIcon(0), CType(aryIcon(1), Integer), hiconLarge, hIconSmall, 1)
@@ -413,7 +405,7 @@ Public Class clsTreeFolder
             If strIcon = String.Empty Then
                 strIcon = strSysPath & "\Shell32.dll,4"
             End If
-            aryIcon = strIcon.Split(CType(",", Char))
+            aryIcon = strIcon.Split(","c)
 
             'アイコンのロード
             clsTreeFolder.ExtractIconEx(aryIcon(0), CType(aryIcon(1), Integer), hiconLarge, hIconSmall, 1)
