@@ -44,10 +44,10 @@ Public Class clsID3TAG
     ''' gives False. The stream is opened before the Try, so a failure to open is not caught here.
     ''' </summary>
     Public Function ReadTag() As Boolean
-        Dim br As System.IO.FileStream
+        Dim fs As System.IO.FileStream
         Dim bytV1(), bytV1data(), bytData(9), bytExtHeader(), bytFrameData() As Byte
         Dim bytFlag As Byte
-        Dim disc As System.IO.FileInfo
+        Dim fi As System.IO.FileInfo
         Dim iLen As Integer
         Dim iTagLen As Integer
         Dim iOffset As Integer = 0
@@ -64,16 +64,16 @@ Public Class clsID3TAG
             Return False
         End If
 
-        disc = New System.IO.FileInfo(strFile)
-        If (disc.Exists = False) Then
+        fi = New System.IO.FileInfo(strFile)
+        If (fi.Exists = False) Then
             Return False
         End If
 
-        br = New System.IO.FileStream(strFile, IO.FileMode.Open, IO.FileAccess.Read)
+        fs = New System.IO.FileStream(strFile, IO.FileMode.Open, IO.FileAccess.Read)
         Dim tmpBuf(9) As Byte
         ' The 10-byte header is "ID3", two version bytes, the flags in byte 5 and a synchsafe size
         ' in bytes 6 to 9.
-        br.Read(tmpBuf, 0, tmpBuf.Length)
+        fs.Read(tmpBuf, 0, tmpBuf.Length)
 
         Try
             If tmpBuf(0).Equals(CByte(Asc("I"c))) And tmpBuf(1).Equals(CByte(Asc("D"c))) And tmpBuf(2).Equals(CByte(Asc("3"c))) Then
@@ -82,18 +82,18 @@ Public Class clsID3TAG
                 If (tmpBuf(5) And 64).Equals(64) Then
                     'Read Extended Header
                     ReDim bytExtHeader(3)
-                    br.Read(bytExtHeader, 0, bytExtHeader.Length)
+                    fs.Read(bytExtHeader, 0, bytExtHeader.Length)
                     iOffset = GetSynchsafe(New Byte() {bytExtHeader(0), bytExtHeader(1), bytExtHeader(2), bytExtHeader(3)})
                 End If
 
                 ' The size excludes the 10-byte header, hence the +10 in the loop bound.
                 iTagLen = GetSynchsafe(New Byte() {tmpBuf(6), tmpBuf(7), tmpBuf(8), tmpBuf(9)})
 
-                br.Position = 10 + iOffset
+                fs.Position = 10 + iOffset
 
-                Do While (br.Position < (iTagLen + 10 + iOffset))
+                Do While (fs.Position < (iTagLen + 10 + iOffset))
                     ' A tag cut short by the end of the file ends reading, as padding does.
-                    If br.Read(bytData, 0, bytData.Length) < bytData.Length Then Exit Do
+                    If fs.Read(bytData, 0, bytData.Length) < bytData.Length Then Exit Do
 
                     ' An all-zero frame header is padding, so reading stops there.
                     If CheckFrameHeader(bytData) = False Then
@@ -104,7 +104,7 @@ Public Class clsID3TAG
                     iLen = GetFrameLength(New Byte() {bytData(4), bytData(5), bytData(6), bytData(7)})
 
                     ReDim bytFrameData(iLen - 1)
-                    br.Read(bytFrameData, 0, bytFrameData.Length)
+                    fs.Read(bytFrameData, 0, bytFrameData.Length)
 
                     ' A repeated frame ID replaces the earlier value. SortedList.Add would throw
                     ' on a duplicate key.
@@ -205,15 +205,15 @@ Public Class clsID3TAG
             ' ID3v1 is the last 128 bytes: "TAG" 3, then 30, 30, 30, 4 (year), 30 (comment) and 1
             ' (genre). A file under 128 bytes gives a negative position, which throws into the
             ' Catch.
-            br.Position = disc.Length - 128
+            fs.Position = fi.Length - 128
 
             ReDim bytV1(2)
-            br.Read(bytV1, 0, bytV1.Length)
+            fs.Read(bytV1, 0, bytV1.Length)
 
             If bytV1(0).Equals(CByte(Asc("T"c))) And bytV1(1).Equals(CByte(Asc("A"c))) And bytV1(2).Equals(CByte(Asc("G"c))) Then
                 'タイトル
                 ReDim bytV1data(29)
-                br.Read(bytV1data, 0, bytV1data.Length)
+                fs.Read(bytV1data, 0, bytV1data.Length)
 
                 ' Zero padding in the 30-byte field stays in the string as NUL characters.
                 strVal = System.Text.Encoding.GetEncoding("Shift-jis").GetString(bytV1data)
@@ -224,7 +224,7 @@ Public Class clsID3TAG
 
                 ReDim bytV1data(29)
                 ' The second 30-byte field is the artist, stored under TPE1.
-                br.Read(bytV1data, 0, bytV1data.Length)
+                fs.Read(bytV1data, 0, bytV1data.Length)
                 strVal = System.Text.Encoding.GetEncoding("Shift-jis").GetString(bytV1data)
 
                 If FrameList.IndexOfKey("TPE1") = -1 Then
@@ -232,7 +232,7 @@ Public Class clsID3TAG
                 End If
 
                 ReDim bytV1data(29)
-                br.Read(bytV1data, 0, bytV1data.Length)
+                fs.Read(bytV1data, 0, bytV1data.Length)
                 strVal = System.Text.Encoding.GetEncoding("Shift-jis").GetString(bytV1data)
 
                 If FrameList.IndexOfKey("TALB") = -1 Then
@@ -240,7 +240,7 @@ Public Class clsID3TAG
                 End If
 
                 ReDim bytV1data(3)
-                br.Read(bytV1data, 0, bytV1data.Length)
+                fs.Read(bytV1data, 0, bytV1data.Length)
                 strVal = System.Text.Encoding.GetEncoding("Shift-jis").GetString(bytV1data)
 
                 If FrameList.IndexOfKey("TYER") = -1 Then
@@ -248,7 +248,7 @@ Public Class clsID3TAG
                 End If
 
                 ReDim bytV1data(29)
-                br.Read(bytV1data, 0, bytV1data.Length)
+                fs.Read(bytV1data, 0, bytV1data.Length)
                 strVal = System.Text.Encoding.GetEncoding("Shift-jis").GetString(bytV1data)
 
                 If FrameList.IndexOfKey("COMM") = -1 Then
@@ -257,7 +257,7 @@ Public Class clsID3TAG
 
                 'ジャンル
                 ReDim bytV1data(0)
-                br.Read(bytV1data, 0, bytV1data.Length)
+                fs.Read(bytV1data, 0, bytV1data.Length)
 
                 ' The genre byte is stored as its number in text, e.g. byte 17 gives "17", not a
                 ' name.
@@ -273,7 +273,7 @@ Public Class clsID3TAG
             End If
         Catch ex As Exception
         Finally
-            br.Close()
+            fs.Close()
         End Try
 
         Return FrameList.Count > 0
@@ -299,7 +299,7 @@ Public Class clsID3TAG
     Private Function GetSynchsafe(ByVal bytData() As Byte) As Integer
         ' Each byte carries 7 bits, with the top bit masked off. E.g. 00 00 02 01 gives 2*128+1 =
         ' 257; the largest value is 268435455.
-        Return (2097152 * (bytData(0) And &H7FS)) + (16384 * (bytData(1) And &H7FS)) + (128 * (bytData(2) And &H7FS)) + (bytData(3) And &H7FS)
+        Return (2097152 * (bytData(0) And &H7F)) + (16384 * (bytData(1) And &H7F)) + (128 * (bytData(2) And &H7F)) + (bytData(3) And &H7F)
     End Function
 
     Private Function GetFrameLength(ByVal bytData() As Byte) As Integer
