@@ -206,7 +206,7 @@ Public Class frmMain
             ' folder text on folder rows. It must be less than the column count.
             intTitleIndex = 0
         Else
-            intTitleIndex = CInt(strIniData.ToString())
+            intTitleIndex = CInt(strIniData)
         End If
 
         cRWini.Key = "Size"
@@ -214,7 +214,7 @@ Public Class frmMain
         If strIniData.Equals(String.Empty) Then
             intSizeIndex = 0
         Else
-            intSizeIndex = CInt(strIniData.ToString())
+            intSizeIndex = CInt(strIniData)
         End If
 
 
@@ -605,7 +605,7 @@ Public Class frmMain
                 End If
 
                 'もしリリースしてるのが強制表示アイテムならその次のアイテムをインデックスに
-                If Me.ltvFile.Items(I).Name.ToString.Chars(0) = "@" Then
+                If Me.ltvFile.Items(I).Name.Chars(0) = "@" Then
                     I += 1
                 End If
 
@@ -687,12 +687,12 @@ Public Class frmMain
                 Next
 
                 '適した書式で
-                saSubItems(I) = String.Format("{" & strItemFormat(I) & "}", strIdData.ToString())
+                saSubItems(I) = String.Format("{" & strItemFormat(I) & "}", strIdData)
             Next
 
             'もしTITLが空だったらファイル名を突っ込んじまえ！
             If saSubItems(intTitleIndex).Trim = String.Empty Then
-                saSubItems(intTitleIndex) = String.Format("{" & strItemFormat(intTitleIndex) & "}", FileInfo.Name.ToString())
+                saSubItems(intTitleIndex) = String.Format("{" & strItemFormat(intTitleIndex) & "}", FileInfo.Name)
             End If
             ' The size fallback is whole kilobytes, rounded by CInt. For example, 3,500,000 bytes
             ' / 1024 = 3417.97, shown as 3418.
@@ -806,7 +806,7 @@ Public Class frmMain
         End If
 
         'もしさっき再生したのがリストアイテム扱いされてない第一カラムならもう1つ進ませる
-        If Me.ltvFile.Items.Item(I2).Name.ToString.Chars(0) = "@" Then
+        If Me.ltvFile.Items.Item(I2).Name.Chars(0) = "@" Then
             I2 += 1
         End If
 
@@ -850,7 +850,7 @@ Public Class frmMain
     End Sub
 
     'ソート
-    Private Sub ltvFile_ColumnClick1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ltvFile.ColumnClick
+    Private Sub ltvFile_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ltvFile.ColumnClick
         Me.ltvFile.ListViewItemSorter = New ListViewItemComparer(e.Column, flgSort, Not blnShowDir)
         ' Toggles between 0 and 1: (0-1)^2 = 1 and (1-1)^2 = 0. The value just passed to the
         ' comparer is the one used for this sort, and the next click uses the other.
@@ -868,7 +868,7 @@ Public Class frmMain
             I = 0
         End If
 
-        If Me.ltvFile.Items.Item(I).Name.ToString.Chars(0) = "@" Then
+        If Me.ltvFile.Items.Item(I).Name.Chars(0) = "@" Then
             I += 1
         End If
 
@@ -881,7 +881,7 @@ Public Class frmMain
 
 
     'ダブルクリックでストリーム開いて再生開始
-    Private Sub ltvFile_DoubleClick1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ltvFile.DoubleClick
+    Private Sub ltvFile_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ltvFile.DoubleClick
         Dim I As Integer
 
         For I = 0 To Me.ltvFile.Items.Count - 1
@@ -891,7 +891,7 @@ Public Class frmMain
             End If
         Next
 
-        If Me.ltvFile.Items.Item(I).Name.ToString.Chars(0) = "@" Then
+        If Me.ltvFile.Items.Item(I).Name.Chars(0) = "@" Then
             '強制表示フォルダーはよけい
             Exit Sub
         End If
@@ -917,9 +917,7 @@ Public Class frmMain
         End Try
 
 
-        I2 = I
-
-        PlayIndex(I2)
+        PlayIndex(I)
 
         ' The queued song is the row after the one double-clicked, wrapping to 0.
         I2 = I + 1
@@ -928,7 +926,7 @@ Public Class frmMain
             I2 = 0
         End If
 
-        If Me.ltvFile.Items.Item(I2).Name.ToString.Chars(0) = "@" Then
+        If Me.ltvFile.Items.Item(I2).Name.Chars(0) = "@" Then
             I2 += 1
         End If
 
@@ -943,7 +941,7 @@ Public Class frmMain
     '再生ボタン：選択している曲
     Private Sub tsbPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbPlay.Click
         If Me.ltvFile.SelectedItems.Count > 0 Then
-            ltvFile_DoubleClick1(sender, e)
+            ltvFile_DoubleClick(sender, e)
         End If
     End Sub
 
@@ -974,7 +972,7 @@ Public Class frmMain
             If I < 0 Then
                 I = Me.ltvFile.Items.Count - 1
             End If
-        Loop While Me.ltvFile.Items.Item(I).Name.ToString.Chars(0) = "@"
+        Loop While Me.ltvFile.Items.Item(I).Name.Chars(0) = "@"
         PlayRow(I)
     End Sub
 
@@ -1069,7 +1067,7 @@ Public Class frmMain
                     intIndex = 0
                 End If
 
-                If Me.ltvFile.Items.Item(intIndex).Name.ToString.Chars(0) = "@" Then
+                If Me.ltvFile.Items.Item(intIndex).Name.Chars(0) = "@" Then
                     intIndex += 1
                 End If
                 ' On a match, moves to the next row, wrapping to 0 and stepping over one folder
