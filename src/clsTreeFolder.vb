@@ -58,9 +58,6 @@ Public Class clsTreeFolder
     Private Shared Function ExtractIconEx(ByVal lpszFile As String, ByVal nIconIndex As Integer, ByRef hiconLarge As IntPtr, ByRef hIconSmall As IntPtr, ByVal nIcons As Integer) As Integer
     End Function
 
-    ''' <summary>
-    ''' The code tests IconMode &gt; 0, so NoIcon must stay 0.
-    ''' </summary>
     Public Enum DisplayIconMode
         NoIcon = 0         'アイコンを表示しない
         Folder = 1         'フォルダアイコンのみを表示
@@ -172,7 +169,7 @@ Public Class clsTreeFolder
 
         ' Icon modes require an ImageList. It is cleared so keys from an earlier Create do not
         ' remain.
-        If (Me.IconMode > 0) Then
+        If (Me.IconMode <> DisplayIconMode.NoIcon) Then
             'アイコン表示の場合はイメージリストコントロールを必須とする対応でいきます。
             If IsNothing(objImgList) Then Return False
             'ImageListをTreeViewに関連付け
@@ -206,7 +203,7 @@ Public Class clsTreeFolder
 
             'イメージリストにまだ登録されていない場合はイメージリストへ追加
             'Treeviewの階層変更してもイメージリストへの追加はそのまま継続してロードされる
-            If Me.IconMode > 0 Then
+            If Me.IconMode <> DisplayIconMode.NoIcon Then
                 If IsNothing(objImgList.Images(shfi.iIcon.ToString)) Then
                     ' Icon.FromHandle does not take ownership of the handle, so DestroyIcon below
                     ' must still release it.
@@ -229,7 +226,7 @@ Public Class clsTreeFolder
 
                 'ImageListにシェルのアイコンを使用している場合のみ情報設定
                 'シェルのアイコンを使用していない場合は値を設定しない <-最初に落ちてました。
-                If Me.IconMode > 0 Then
+                If Me.IconMode <> DisplayIconMode.NoIcon Then
                     .Nodes(strNodeName).ImageKey = shfi.iIcon.ToString
                     .Nodes(strNodeName).SelectedImageKey = shfi.iIcon.ToString
                 End If
@@ -349,7 +346,7 @@ Public Class clsTreeFolder
                     .Nodes(dirSub.Name).Tag = New System.Text.StringBuilder().Append(.Tag).Append(dirSub.Name).Append("\").ToString
 
                     '表示するアイコンの設定 (!NoIcon = Icon設定する)
-                    If Me.IconMode > 0 Then
+                    If Me.IconMode <> DisplayIconMode.NoIcon Then
                         .Nodes(dirSub.Name).ImageKey = strCloseIcon
                         .Nodes(dirSub.Name).SelectedImageKey = strOpenIcon
                     End If
