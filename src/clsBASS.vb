@@ -76,7 +76,7 @@ Public Class clsBASS
     ''' empty.
     ''' </summary>
     Private strm(1) As Integer
-    Private pFUllPath As String = String.Empty
+    Private pFullPath As String = String.Empty
     Private pNEXTPath As String = String.Empty
     Private hWnd As Integer = 0
     Private WithEvents pTimer As New Windows.Forms.Timer
@@ -85,10 +85,10 @@ Public Class clsBASS
     Public Event NextPlay()
     Public Property FullPath() As String
         Get
-            Return Me.pFUllPath
+            Return Me.pFullPath
         End Get
         Set(ByVal value As String)
-            Me.pFUllPath = value
+            Me.pFullPath = value
         End Set
     End Property
     Public Property NextFullPath() As String
